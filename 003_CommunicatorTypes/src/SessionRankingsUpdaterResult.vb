@@ -1,0 +1,6 @@
+''' <summary>
+''' Adds no members beyond CommunicationResult.
+''' </summary>
+Public Class SessionRankingsUpdaterResult
+   Inherits CommunicationResult
+End Class
