@@ -229,27 +229,35 @@ Public Class ApiClient
 
 
     ''' <summary>
-    ''' This has no try/catch, so network and JSON errors propagate to the caller. Only a non-200
-    ''' status becomes a failed result.
+    ''' Only a 200 status is read as the server's answer. Any other status, and any network or JSON
+    ''' error, becomes a failed result, as in PostAsync.
     ''' </summary>
     Private Async Function GetAsync(Of TResponse As {CommunicationResult, New})(resource As String) As Task(Of TResponse)
-        Using httpClient As HttpClient = New HttpClient()
-            Dim httpResponse As HttpResponseMessage = Await httpClient.SendAsync(New HttpRequestMessage(HttpMethod.Get, $"{Endpoint}/{resource}"))
-            If httpResponse.StatusCode <> Net.HttpStatusCode.OK Then
-                Return New TResponse() With {
-                    .Success = False,
-                    .Errors = New List(Of String) From {httpResponse.ReasonPhrase}
-                }
-            End If
-            Dim t2objectResponse As String = Await httpResponse.Content.ReadAsStringAsync()
-            Return JsonConvert.DeserializeObject(Of TResponse)(t2objectResponse)
-        End Using
+        Try
+            Using httpClient As HttpClient = New HttpClient()
+                httpClient.Timeout = TimeSpan.FromSeconds(TimeOutInSeconds)
+                Dim httpResponse As HttpResponseMessage = Await httpClient.SendAsync(New HttpRequestMessage(HttpMethod.Get, $"{Endpoint}/{resource}"))
+                If httpResponse.StatusCode <> Net.HttpStatusCode.OK Then
+                    Return New TResponse() With {
+                        .Success = False,
+                        .Errors = New List(Of String) From {httpResponse.ReasonPhrase}
+                    }
+                End If
+                Dim t2objectResponse As String = Await httpResponse.Content.ReadAsStringAsync()
+                Return JsonConvert.DeserializeObject(Of TResponse)(t2objectResponse)
+            End Using
+        Catch ex As Exception
+            Logger.Error(ex)
+            Return New TResponse() With {
+                .Success = False,
+                .Errors = New List(Of String) From {$"External error: {ex.Message}"}
+            }
+        End Try
     End Function
     Private Async Function PostAsync(Of TRequest As CommunicationRequest, TResponse As {CommunicationResult, New})(request As TRequest, resource As String) As Task(Of TResponse)
         Logger.Debug($"Endpoint: {Endpoint}, Action: {resource}")
         Try
             Using httpClient As HttpClient = New HttpClient()
-                ' Only POST calls get this timeout. GetAsync keeps the HttpClient default.
                 httpClient.Timeout = TimeSpan.FromSeconds(TimeOutInSeconds)
                 Dim requestObject As String = JsonConvert.SerializeObject(request)
 
@@ -268,7 +276,7 @@ Public Class ApiClient
                     ' receives.
                     byteArrayContent.Headers.ContentLength = compressedStream.Length
                     httpRequest.Content = byteArrayContent
-                    Logger.Debug($"Gzipped content(as base64 string): {Convert.ToBase64String(gzipContent)}")
+                    Logger.Debug($"Gzipped content(as base64 string): {System.Convert.ToBase64String(gzipContent)}")
                 Else
                     Dim stringContent = New StringContent(requestObject, UTF8, "application/json")
                     httpRequest.Content = stringContent

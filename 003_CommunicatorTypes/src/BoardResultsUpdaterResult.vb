@@ -1,0 +1,3 @@
+Public Class BoardResultsUpdaterResult
+    Inherits CommunicationResult
+End Class

@@ -1,0 +1,5 @@
+''' <summary>
+''' Base of every request that ApiClient posts.
+''' </summary>
+Public Class CommunicationRequest
+End Class

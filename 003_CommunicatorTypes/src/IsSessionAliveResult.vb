@@ -1,0 +1,3 @@
+Public Class IsSessionAliveResult
+    Inherits CommunicationResult
+End Class

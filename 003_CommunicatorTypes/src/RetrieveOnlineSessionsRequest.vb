@@ -1,0 +1,5 @@
+Public Class RetrieveOnlineSessionsRequest
+    Inherits CommunicationRequest
+    Public Property verificationCode As String
+    Public Property clubNumber As String
+End Class

@@ -1,0 +1,3 @@
+Public Class SessionCreatorResult
+    Inherits CommunicationResult
+End Class

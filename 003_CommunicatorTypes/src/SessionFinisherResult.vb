@@ -1,0 +1,3 @@
+Public Class SessionFinisherResult
+    Inherits CommunicationResult
+End Class
