@@ -1,5 +1,3 @@
-Imports CommunicatorTypes
-
 ''' <summary>
 ''' Links an online event to a session. Each section added carries its round duration.
 ''' </summary>

@@ -1,5 +1,3 @@
-Imports CommunicatorTypes
-
 ''' <summary>
 ''' Read-only COM view over a CommunicationResult.
 ''' </summary>

@@ -1,7 +1,5 @@
-Imports CommunicatorTypes
-
 ''' <summary>
-''' Read-only COM view over a IsSessionAliveResult.
+''' Read-only COM view over an IsSessionAliveResult.
 ''' </summary>
 <ComClass(ComIsSessionAliveResult.ClassId, ComIsSessionAliveResult.InterfaceId, ComIsSessionAliveResult.EventsId)>
 Public Class ComIsSessionAliveResult

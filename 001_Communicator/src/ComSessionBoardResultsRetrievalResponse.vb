@@ -1,5 +1,3 @@
-Imports CommunicatorTypes
-
 ''' <summary>
 ''' Read-only COM view of a board results retrieval result, with the board results wrapped as COM
 ''' objects.
