@@ -240,12 +240,12 @@ Public Class BackEndServer
     Private Function SessionOf(query As Specialized.NameValueCollection, ByRef failure As CommunicationResult) As StoredSession
         Dim dto = JObject.Parse(query("sessionDTO"))
         Dim club = FindClub(dto)
-        Dim session = If(club Is Nothing, Nothing, FindSession(club, dto))
         If club Is Nothing Then
             failure = Failed("Unknown club or wrong verification code.")
-        ElseIf session Is Nothing Then
-            failure = Failed($"Unknown session '{dto("internalid")}'.")
+            Return Nothing
         End If
+        Dim session = FindSession(club, dto)
+        If session Is Nothing Then failure = Failed($"Unknown session '{dto("internalid")}'.")
         Return session
     End Function
 
