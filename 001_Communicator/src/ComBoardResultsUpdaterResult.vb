@@ -16,6 +16,7 @@ Public Class ComBoardResultsUpdaterResult
 
     Public Sub New()
         MyBase.New()
+        _updaterResult = New BoardResultsUpdaterResult()
     End Sub
 
     Public Sub New(result As BoardResultsUpdaterResult)

@@ -16,6 +16,7 @@ Public Class ComGetOnlineSessionsResult
 
     Public Sub New()
         MyBase.New()
+        _sessionsResult = New RetrieveOnlineSessionsResult()
     End Sub
 
     Public Sub New(result As RetrieveOnlineSessionsResult)

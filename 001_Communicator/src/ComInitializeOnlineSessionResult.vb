@@ -16,6 +16,7 @@ Public Class ComInitializeOnlineSessionResult
 
     Public Sub New()
         MyBase.New()
+        _initializeResult = New CommunicationResult()
     End Sub
 
     Public Sub New(result As CommunicationResult)

@@ -16,6 +16,7 @@ Public Class ComIsSessionAliveResult
 
     Public Sub New()
         MyBase.New()
+        _aliveResult = New IsSessionAliveResult()
     End Sub
 
     Public Sub New(result As IsSessionAliveResult)

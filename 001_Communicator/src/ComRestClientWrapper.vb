@@ -529,7 +529,7 @@ Public Class ComRestClientWrapper
         Dim config As New NLog.Config.LoggingConfiguration()
         Dim fileTarget As New NLog.Targets.FileTarget() With {
             .Name = "f",
-            .FileName = newPath & "${shortdate}.log",
+            .FileName = IO.Path.Combine(newPath, "${shortdate}.log"),
             .Layout = "${longdate} ${uppercase:${level}} ${message}"
         }
         ' Rules for mapping loggers to targets

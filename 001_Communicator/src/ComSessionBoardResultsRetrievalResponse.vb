@@ -15,6 +15,7 @@ Public Class ComSessionBoardResultsRetrievalResponse
 
     Public Sub New()
         'Needed for COM registration
+        _retrievalResult = New SessionBoardResultsRetrievalResult()
     End Sub
 
     Public Sub New(ByVal result As SessionBoardResultsRetrievalResult)

@@ -18,11 +18,12 @@ Public Class ComSessionCreatorResult
     Private _creatorResult As SessionCreatorResult
 
     ''' <summary>
-    ''' COM creation needs a public parameterless constructor. An instance made this way has no
-    ''' wrapped result.
+    ''' COM creation needs a public parameterless constructor. An instance made this way wraps an
+    ''' empty result.
     ''' </summary>
     Public Sub New()
         MyBase.New()
+        _creatorResult = New SessionCreatorResult()
     End Sub
 
     Public Sub New(creatorResult As SessionCreatorResult)

@@ -3,7 +3,7 @@ Imports CommunicatorTypes
 
 ''' <summary>
 ''' Read-only COM view over a SessionFinisherResult. The parameterless constructor exists for COM
-''' creation and leaves the wrapped result unset.
+''' creation and wraps an empty result.
 ''' </summary>
 <ComClass(ComSessionFinisherResult.ClassId, ComSessionFinisherResult.InterfaceId, ComSessionFinisherResult.EventsId)> _
 Public Class ComSessionFinisherResult
@@ -20,6 +20,7 @@ Public Class ComSessionFinisherResult
 
     Public Sub New()
         MyBase.New()
+        _finisherResult = New SessionFinisherResult()
     End Sub
 
     Public Sub New(finisherResult As SessionFinisherResult)

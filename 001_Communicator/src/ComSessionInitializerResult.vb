@@ -3,7 +3,7 @@ Imports CommunicatorTypes
 
 ''' <summary>
 ''' Read-only COM view over a SessionInitializerResult. The parameterless constructor serves COM
-''' creation and leaves nothing wrapped.
+''' creation and wraps an empty result.
 ''' </summary>
 <ComClass(ComSessionInitializerResult.ClassId, ComSessionInitializerResult.InterfaceId, ComSessionInitializerResult.EventsId)> _
 Public Class ComSessionInitializerResult
@@ -20,6 +20,7 @@ Public Class ComSessionInitializerResult
 
     Public Sub New()
         MyBase.New()
+        _initializerResult = New SessionInitializerResult()
     End Sub
 
     Public Sub New(initializerResult As SessionInitializerResult)

@@ -3,7 +3,7 @@ Imports CommunicatorTypes
 
 ''' <summary>
 ''' Read-only COM view over a SessionRankingsUpdaterResult. When created through the parameterless
-''' constructor, nothing is wrapped.
+''' constructor, it wraps an empty result.
 ''' </summary>
 <ComClass(ComSessionRankingsUpdaterResult.ClassId, ComSessionRankingsUpdaterResult.InterfaceId, ComSessionRankingsUpdaterResult.EventsId)> _
 Public Class ComSessionRankingsUpdaterResult
@@ -20,6 +20,7 @@ Public Class ComSessionRankingsUpdaterResult
 
     Public Sub New()
         MyBase.New()
+        _sessionRankingsUpdaterResult = New SessionRankingsUpdaterResult()
     End Sub
 
     Public Sub New(SessionRankingsUpdaterResult As SessionRankingsUpdaterResult)

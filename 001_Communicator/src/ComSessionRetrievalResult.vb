@@ -20,6 +20,7 @@ Public Class ComSessionRetrievalResult
 
     Public Sub New()
         MyBase.New()
+        _retrievalResult = New SessionRetrievalResult()
     End Sub
 
     Public Sub New(retrievalResult As SessionRetrievalResult)

@@ -18,6 +18,7 @@ Public Class ComSessionRetrieveOnlineDataResponse
 
     Public Sub New()
         'Needed for COM registration
+        _retrievalResult = New SessionOnlineDataRetrievalResult()
     End Sub
     ''' <summary>
     ''' Every property reads the wrapped result, so it must be non-null. The parameterless

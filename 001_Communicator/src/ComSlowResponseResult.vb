@@ -11,12 +11,13 @@ Public Class ComSlowResponseResult
     Public Const EventsId As String = "a6a729ab-27ff-44c2-8154-e4362eb13813"
 
     ''' <summary>
-    ''' Filled only by the second constructor, and every property reads it.
+    ''' Filled by both constructors, and every property reads it.
     ''' </summary>
     Dim _slowResponseResult As SlowResponseResult
 
     Public Sub New()
         'Needed for COM registration
+        _slowResponseResult = New SlowResponseResult()
     End Sub
 
     ''' <summary>

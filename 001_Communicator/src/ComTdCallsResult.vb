@@ -18,10 +18,11 @@ Public Class ComTdCallsResult
 
     Public Sub New()
         'Needed for COM registration
+        _tdCallResult = New TdCallResult()
     End Sub
 
     ''' <summary>
-    ''' Success and Errors read the wrapped result, so the value passed here must be non-null.
+    ''' Success and Errors read and write the wrapped result, so the value passed here must be non-null.
     ''' </summary>
     Public Sub New(ByVal tdCallResult As TdCallResult)
         _tdCallResult = tdCallResult
@@ -32,7 +33,7 @@ Public Class ComTdCallsResult
             Return _tdCallResult.Success
         End Get
         Set(value As Boolean)
-            _success = value
+            _tdCallResult.Success = value
         End Set
     End Property
 

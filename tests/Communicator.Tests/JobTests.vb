@@ -133,8 +133,11 @@ Public Class JobTests
         Dim stored = CreatedSession(wrapper, "td-1")
         Dim request As New ComTdCallsRequest With {.clubNumber = Club, .verificationCode = Code, .internalid = "td-1"}
         request.tdCalls.Add(New ComTdCall With {.sectionNumber = "1", .round = "2", .table = "5", .time = "20:14"})
-        Assert.True(wrapper.UpdateTdCalls(request).Success)
+        Dim result = wrapper.UpdateTdCalls(request)
+        Assert.True(result.Success)
         Assert.Equal("5", stored.tdCalls.Single().table)
+        result.Success = False
+        Assert.False(result.Success)
     End Sub
 
     <Fact>

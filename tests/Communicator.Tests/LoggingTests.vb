@@ -21,6 +21,12 @@ Public Class LoggingTests
         Dim log = File.ReadAllText(Directory.GetFiles(folder, "*.log").Single())
         Assert.Contains("DEBUG CRCW: Entering IsSessionAlive (logged-on)", log)
         Assert.DoesNotContain("logged-off", log)
+
+        Dim bareFolder = folder.TrimEnd(Path.DirectorySeparatorChar) & "-bare"
+        wrapper.Logging = True
+        wrapper.LoggingPath = bareFolder
+        LogManager.Flush()
+        Assert.Contains("LoggingPath changed", File.ReadAllText(Directory.GetFiles(bareFolder, "*.log").Single()))
     End Sub
 
     <Fact>
