@@ -457,7 +457,7 @@ Public Class ComRestClientWrapper
             InitializeRestClient(EndPoint, timeOutInSeconds)
         End If
         Logger.Debug("CRCW: Entering SlowResponse with " & responseTime.ToString() & " secs.")
-        Return New ComSlowResponseResult(_client.SlowResponseAsync().Result)
+        Return New ComSlowResponseResult(_client.SlowResponseAsync(responseTime).Result)
     End Function
 
     Public Function GetOnlineSessions(request As ComGetOnlineSessionsRequest) As ComGetOnlineSessionsResult

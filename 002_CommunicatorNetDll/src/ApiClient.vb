@@ -91,6 +91,7 @@ Public Class ApiClient
                 rule.EnableLoggingForLevel(logLevel)
             End If
         Next
+        LogManager.ReconfigExistingLoggers()
         Logger.Log(LogLevel.Debug, "RCW:  Just changed NLog LogLevel in RestClientWrapper")
     End Sub
 
@@ -189,8 +190,8 @@ Public Class ApiClient
         Logger.Debug("RCW:  Update Td Calls: " & tCUReq.tdCalls.Count)
         Return Await PostAsync(Of TdCallRequest, TdCallResult)(tCUReq, SessionTDCalls)
     End Function
-    Public Async Function SlowResponseAsync() As Task(Of SlowResponseResult)
-        Return Await GetAsync(Of SlowResponseResult)(SessionSlowResponse)
+    Public Async Function SlowResponseAsync(responseTime As Single) As Task(Of SlowResponseResult)
+        Return Await GetAsync(Of SlowResponseResult)($"{SessionSlowResponse}?responseTime={responseTime.ToString(Globalization.CultureInfo.InvariantCulture)}")
     End Function
     Public Async Function GetOnlineSessionsAsync(request As RetrieveOnlineSessionsRequest
     ) As Task(Of RetrieveOnlineSessionsResult)

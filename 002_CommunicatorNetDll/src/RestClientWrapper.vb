@@ -325,14 +325,15 @@ Public Class RestClientWrapper
                 rule.EnableLoggingForLevel(logLevel)
             End If
         Next
+        LogManager.ReconfigExistingLoggers()
         ' The message goes through the class logger, so it is written only if Debug is enabled for
         ' a rule that covers this logger.
         Logger.Log(NLog.LogLevel.Debug, "RCW:  Just changed NLog LogLevel in RestClientWrapper")
     End Sub
 
     ''' <summary>
-    ''' Calls the session/slowresponse resource with GET and the same timeout and error handling as
-    ''' the other calls.
+    ''' Calls the session/slowresponse resource with GET, asking for an answer after responseTime
+    ''' seconds, with the same timeout and error handling as the other calls.
     ''' </summary>
     Public Function SlowResponse(ByVal responseTime As Single) As SlowResponseResult
         Dim request As New RestRequest
@@ -345,6 +346,7 @@ Public Class RestClientWrapper
             request.Method = RestSharp.Method.GET
             request.Resource = "session/slowresponse"
             request.RequestFormat = DataFormat.Json
+            request.AddParameter("responseTime", responseTime.ToString(Globalization.CultureInfo.InvariantCulture))
             request.Timeout = TimeOutInSeconds * 1000
 
             response = Client.Execute(Of SlowResponseResult)(request)

@@ -90,7 +90,8 @@ Public Class BackEndServer
         Dim response = context.Response
         Try
             Dim route = context.Request.Url.AbsolutePath.Trim("/"c)
-            If route = "session/slowresponse" Then Thread.Sleep(TimeSpan.FromSeconds(_slowSeconds))
+            Dim asked = context.Request.QueryString("responseTime")
+            If route = "session/slowresponse" Then Thread.Sleep(TimeSpan.FromSeconds(If(asked Is Nothing, _slowSeconds, Double.Parse(asked, CultureInfo.InvariantCulture))))
             Dim result As CommunicationResult
             SyncLock Sessions
                 result = Dispatch(context.Request, route)

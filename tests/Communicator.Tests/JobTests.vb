@@ -152,15 +152,18 @@ Public Class JobTests
 
     <Fact>
     Public Sub SlowResponseWithinAndPastTheTimeout()
-        Assert.True(Wrapper().SlowResponse().Success)
+        Assert.True(Wrapper().SlowResponse(1).Success)
         Dim impatient = Wrapper()
         impatient.TimeOutInSeconds = 1
         Dim late = impatient.SlowResponse()
         Assert.False(late.Success)
         Assert.StartsWith("External error", late.Errors(0))
-        Dim restLate = New RestClientWrapper With {.Endpoint = _backEnd.Endpoint, .TimeOutInSeconds = 1}.SlowResponse(2)
+        Assert.True(impatient.SlowResponse(0).Success)
+        Dim rest As New RestClientWrapper With {.Endpoint = _backEnd.Endpoint, .TimeOutInSeconds = 1}
+        Dim restLate = rest.SlowResponse(2)
         Assert.False(restLate.Success)
         Assert.NotEmpty(restLate.Errors)
+        Assert.True(rest.SlowResponse(0).Success)
     End Sub
 
     <Fact>

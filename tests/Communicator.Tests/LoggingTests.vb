@@ -37,9 +37,12 @@ Public Class LoggingTests
         config.LoggingRules.Add(communicatorRule)
         config.LoggingRules.Add(otherRule)
         LogManager.Configuration = config
+        Dim existing = LogManager.GetLogger("existing")
 
         Call New ApiClient("unused").setLogLevel(LogLevel.Debug, "^communicator")
+        Assert.True(existing.IsDebugEnabled)
         Call New RestClientWrapper().setLogLevel(LogLevel.Trace, "communicator")
+        Assert.True(existing.IsTraceEnabled)
         Assert.True(communicatorRule.IsLoggingEnabledForLevel(LogLevel.Debug))
         Assert.True(communicatorRule.IsLoggingEnabledForLevel(LogLevel.Trace))
         Assert.False(otherRule.IsLoggingEnabledForLevel(LogLevel.Debug))
