@@ -115,15 +115,15 @@ Public Class ComRestClientWrapper
         Return New ComSessionCreatorResult(result)
     End Function
 
-    Public Function InitializeSession(cSFReq As ComSessionInitializerRequest) As ComSessionInitializerResult
+    Public Function InitializeSession(cSIReq As ComSessionInitializerRequest) As ComSessionInitializerResult
         If _client Is Nothing Then
             InitializeRestClient(EndPoint, timeOutInSeconds)
         End If
         ' Each input list is copied into a VB Collection of CommunicatorTypes objects in input
         ' order. An empty list gives an empty Collection, which is still sent.
         Dim handrecords = New Collection
-        Logger.Debug("CRCW: Nbr of handrecords: " & cSFReq.handrecords.Count.ToString())
-        For Each item In cSFReq.handrecords
+        Logger.Debug("CRCW: Nbr of handrecords: " & cSIReq.handrecords.Count.ToString())
+        For Each item In cSIReq.handrecords
             handrecords.Add(
                         New handrecord With {
                         .sectionNumber = item.sectionNumber,
@@ -149,8 +149,8 @@ Public Class ComRestClientWrapper
         Next
 
         Dim boardanalysis = New Collection
-        Logger.Debug("CRCW: Nbr of board analysis: " & cSFReq.boardanalysis.Count.ToString())
-        For Each item In cSFReq.boardanalysis
+        Logger.Debug("CRCW: Nbr of board analysis: " & cSIReq.boardanalysis.Count.ToString())
+        For Each item In cSIReq.boardanalysis
             boardanalysis.Add(
                         New boardanalysis With {
                         .sectionNumber = item.sectionNumber,
@@ -184,8 +184,8 @@ Public Class ComRestClientWrapper
         Next
 
         Dim movements = New Collection
-        Logger.Debug("CRCW: Nbr of movements: " & cSFReq.movements.Count.ToString())
-        For Each item In cSFReq.movements
+        Logger.Debug("CRCW: Nbr of movements: " & cSIReq.movements.Count.ToString())
+        For Each item In cSIReq.movements
             movements.Add(
                         New movement With {
                         .sectionNumber = item.sectionNumber,
@@ -202,8 +202,8 @@ Public Class ComRestClientWrapper
         Next
 
         Dim players = New Collection
-        Logger.Debug("CRCW: Nbr of players: " & cSFReq.players.Count.ToString())
-        For Each item In cSFReq.players
+        Logger.Debug("CRCW: Nbr of players: " & cSIReq.players.Count.ToString())
+        For Each item In cSIReq.players
             ' Each player name is written at Debug level, so names reach the log file whenever
             ' Logging is on.
             Logger.Debug("Name:  " & item.playerName)
@@ -220,8 +220,8 @@ Public Class ComRestClientWrapper
         Next
 
         Dim sections = New Collection
-        Logger.Debug("CRCW: Nbr of sections: " & cSFReq.sections.Count.ToString())
-        For Each item In cSFReq.sections
+        Logger.Debug("CRCW: Nbr of sections: " & cSIReq.sections.Count.ToString())
+        For Each item In cSIReq.sections
             sections.Add(
                         New section With {
                         .sectionNumber = item.sectionNumber,
@@ -235,9 +235,9 @@ Public Class ComRestClientWrapper
 
         ' Create an initialize object
         Dim sInitRequest As SessionInitializerRequest = New SessionInitializerRequest() With {
-                .clubNumber = cSFReq.clubNumber,
-                .verificationCode = cSFReq.verificationCode,
-                .internalid = cSFReq.internalid,
+                .clubNumber = cSIReq.clubNumber,
+                .verificationCode = cSIReq.verificationCode,
+                .internalid = cSIReq.internalid,
                 .sections = sections,
                 .players = players,
                 .handrecords = handrecords,
@@ -364,7 +364,7 @@ Public Class ComRestClientWrapper
         Return New ComBoardResultsUpdaterResult(result)
     End Function
 
-    Public Function UpdateSessionRankings(cSRReq As ComSessionRankingsUpdaterRequest) As ComSessionRankingsUpdaterResult
+    Public Function UpdateSessionRankings(cSRUReq As ComSessionRankingsUpdaterRequest) As ComSessionRankingsUpdaterResult
         If _client Is Nothing Then
             InitializeRestClient(EndPoint, timeOutInSeconds)
         End If
@@ -372,8 +372,8 @@ Public Class ComRestClientWrapper
         Logger.Debug("CRCW: Entering UpdateSessionRankings")
         Dim rColl As Collection = New Collection()
         Dim result As CommunicatorTypes.SessionRankingsUpdaterResult
-        With cSRReq
-            For Each item In cSRReq.rankings
+        With cSRUReq
+            For Each item In cSRUReq.rankings
                 rColl.Add(New CommunicatorTypes.ranking With {
                                .sectionNumber = item.sectionNumber,
                                .pairNumber = item.pairNumber,
@@ -383,9 +383,9 @@ Public Class ComRestClientWrapper
                               })
             Next
             Dim sRankingsRequest As CommunicatorTypes.SessionRankingsUpdaterRequest = New CommunicatorTypes.SessionRankingsUpdaterRequest() With {
-                .clubNumber = cSRReq.clubNumber,
-                .verificationCode = cSRReq.verificationCode,
-                .internalid = cSRReq.internalid,
+                .clubNumber = cSRUReq.clubNumber,
+                .verificationCode = cSRUReq.verificationCode,
+                .internalid = cSRUReq.internalid,
                 .rankings = rColl}
             result = _client.UpdateSessionRankingsAsync(sRankingsRequest).Result
         End With
@@ -492,14 +492,14 @@ Public Class ComRestClientWrapper
             InitializeRestClient(Endpoint, TimeOutInSeconds)
         End If
 
-        Dim getBoardResultsRequest = New CommunicatorTypes.SessionOnlineDataRetrievalRequest() With {
+        Dim getOnlineDataRequest = New CommunicatorTypes.SessionOnlineDataRetrievalRequest() With {
             .clubNumber = request.clubNumber,
             .internalid = request.internalid,
             .verificationCode = request.verificationCode,
             .players = request.players,
             .boardResults = request.boardResults
         }
-        Dim result As CommunicatorTypes.SessionOnlineDataRetrievalResult = _client.RetrieveOnlineDataAsync(getBoardResultsRequest).Result
+        Dim result As CommunicatorTypes.SessionOnlineDataRetrievalResult = _client.RetrieveOnlineDataAsync(getOnlineDataRequest).Result
         Return New ComSessionRetrieveOnlineDataResponse(result)
     End Function
 

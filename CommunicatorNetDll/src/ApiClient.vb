@@ -244,8 +244,8 @@ Public Class ApiClient
                         .Errors = New List(Of String) From {httpResponse.ReasonPhrase}
                     }
                 End If
-                Dim t2objectResponse As String = Await httpResponse.Content.ReadAsStringAsync()
-                Return JsonConvert.DeserializeObject(Of TResponse)(t2objectResponse)
+                Dim jsonResponse As String = Await httpResponse.Content.ReadAsStringAsync()
+                Return JsonConvert.DeserializeObject(Of TResponse)(jsonResponse)
             End Using
         Catch ex As Exception
             Logger.Error(ex)

@@ -338,7 +338,7 @@ Public Class RestClientWrapper
     Public Function SlowResponse(ByVal responseTime As Single) As SlowResponseResult
         Dim request As New RestRequest
         Dim response As IRestResponse(Of SlowResponseResult)
-        Dim sRUResult As SlowResponseResult
+        Dim sRResult As SlowResponseResult
         Client = New RestClient(Endpoint)
         logger.Debug("RCW:  SlowResponse with " + responseTime.ToString + " secs.")
 
@@ -353,8 +353,8 @@ Public Class RestClientWrapper
             If response.ResponseStatus = RestSharp.ResponseStatus.Completed Then
                 Return response.Data
             Else
-                sRUResult = New SlowResponseResult() With {.Success = False, .Errors = New List(Of String)(New String() {response.ErrorMessage})}
-                Return sRUResult
+                sRResult = New SlowResponseResult() With {.Success = False, .Errors = New List(Of String)(New String() {response.ErrorMessage})}
+                Return sRResult
             End If
         Catch ex As Exception
             logger.Error(ex.Message)
