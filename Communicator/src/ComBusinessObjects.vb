@@ -21,15 +21,12 @@ Public Class ComPlayer
     ''' copied and stays Nothing.
     ''' </summary>
     Public Sub New(player As CommunicatorTypes.OnlinePlayer)
-        ' DirectCast reads these members as declared on player. If OnlinePlayer redeclares one of
-        ' these names, the player value is copied, not the OnlinePlayer one.
-        Me.sectionNumber = DirectCast(player, CommunicatorTypes.player).sectionNumber
-        Me.pairNumber = DirectCast(player, CommunicatorTypes.player).pairNumber
-        Me.playerNumber = DirectCast(player, CommunicatorTypes.player).playerNumber
-        Me.direction = DirectCast(player, CommunicatorTypes.player).direction
-        Me.memberNumber = DirectCast(player, CommunicatorTypes.player).memberNumber
-        Me.playerName = DirectCast(player, CommunicatorTypes.player).playerName
-        ' firstName and lastName are read through OnlinePlayer itself, without the cast.
+        Me.sectionNumber = player.sectionNumber
+        Me.pairNumber = player.pairNumber
+        Me.playerNumber = player.playerNumber
+        Me.direction = player.direction
+        Me.memberNumber = player.memberNumber
+        Me.playerName = player.playerName
         Me.firstName = player.firstName
         Me.lastName = player.lastName
     End Sub

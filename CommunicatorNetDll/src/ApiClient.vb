@@ -220,8 +220,7 @@ Public Class ApiClient
         dict("players") = request.players
         dict("boardResults") = request.boardResults
         Dim queryString = dict.ToString()
-        Dim uri = $"{SessionRetrieveOnlineData}?{queryString}"
-        Return Await GetAsync(Of SessionOnlineDataRetrievalResult)(uri)
+        Return Await GetAsync(Of SessionOnlineDataRetrievalResult)($"{SessionRetrieveOnlineData}?{queryString}")
     End Function
 
     Public Async Function InitializeOnlineEventAsync(request As SessionInitializeOnlineEventRequest) As Task(Of CommunicationResult)
@@ -270,17 +269,16 @@ Public Class ApiClient
                 If requestObject.Length > CompressionThreshold Then
                     Dim gzipContent = GetGZipCompressedString(requestObject)
                     Dim compressedStream = New MemoryStream(gzipContent)
-                    Dim byteArrayContent = New StreamContent(compressedStream)
-                    byteArrayContent.Headers.Add("Content-Encoding", "gzip")
-                    byteArrayContent.Headers.ContentType = New System.Net.Http.Headers.MediaTypeHeaderValue("application/json")
+                    Dim compressedContent = New StreamContent(compressedStream)
+                    compressedContent.Headers.Add("Content-Encoding", "gzip")
+                    compressedContent.Headers.ContentType = New System.Net.Http.Headers.MediaTypeHeaderValue("application/json")
                     ' Sets the length explicitly to the compressed size, which is what the server
                     ' receives.
-                    byteArrayContent.Headers.ContentLength = compressedStream.Length
-                    httpRequest.Content = byteArrayContent
+                    compressedContent.Headers.ContentLength = compressedStream.Length
+                    httpRequest.Content = compressedContent
                     Logger.Debug($"Gzipped content(as base64 string): {System.Convert.ToBase64String(gzipContent)}")
                 Else
-                    Dim stringContent = New StringContent(requestObject, UTF8, "application/json")
-                    httpRequest.Content = stringContent
+                    httpRequest.Content = New StringContent(requestObject, UTF8, "application/json")
                     Logger.Debug($"Uncompressed content: {requestObject}")
 
                 End If
@@ -292,7 +290,7 @@ Public Class ApiClient
                     .Success = False,
                     .Errors = New List(Of String) From {httpResponse.ReasonPhrase}
                 }
-                    Dim rejectedContent = Await httpResponse.Content.ReadAsStringAsync()
+                    Await httpResponse.Content.ReadAsStringAsync()
                     Logger.Debug($"{resource} rejected by the server: {httpResponse.StatusCode}: '{httpResponse.ReasonPhrase}'")
                     Return rejectedResult
                 End If
